@@ -37,7 +37,7 @@ Partial Class Canais
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "Canais"
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "Canais"
         Me.TopMost = True
         Me.ResumeLayout(False)

@@ -18,8 +18,8 @@ Public Class Canais
         ' WorkingArea excludes the taskbar, so the window sits just above it.
         Me.Left = Screen.PrimaryScreen.WorkingArea.Width - Me.Width
         Me.Top = Screen.PrimaryScreen.WorkingArea.Height - Me.Height
-        ' Paths are relative to the current directory, and the folder must already exist, since
-        ' the download does not create it.
+        ' Paths are relative to the current directory; the download does not create the folder.
+        IO.Directory.CreateDirectory("Pacote de Canais")
         webclient2.DownloadFileAsync(New Uri("http://files.example/3.1/Pacote/Desenhos.txt"), "Pacote de Canais\Desenhos.txt")
         webclient3.DownloadFileAsync(New Uri("http://files.example/3.1/Pacote/Abertos.txt"), "Pacote de Canais\Abertos.txt")
         webclient4.DownloadFileAsync(New Uri("http://files.example/3.1/Pacote/Esportivos.txt"), "Pacote de Canais\Esportivos.txt")
