@@ -31,11 +31,15 @@ Public Class Canais
         webclient10.DownloadFileAsync(New Uri("http://files.example/3.1/Pacote/Adulto.txt"), "Pacote de Canais\Adulto.txt")
     End Sub
 
+    Dim downloadsPending As Integer = 9
+
     ''' <summary>
-    ''' This runs on success, error or cancellation alike, because e.Error is not checked, and it
-    ''' does not wait for the other downloads.
+    ''' This runs as each of the nine downloads ends, on success, error or cancellation alike, because
+    ''' e.Error is not checked, and opens Form1 once the last one has ended.
     ''' </summary>
-    Private Sub webclient10_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles webclient10.DownloadFileCompleted
+    Private Sub webclient10_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles webclient2.DownloadFileCompleted, webclient3.DownloadFileCompleted, webclient4.DownloadFileCompleted, webclient5.DownloadFileCompleted, webclient6.DownloadFileCompleted, webclient7.DownloadFileCompleted, webclient8.DownloadFileCompleted, webclient9.DownloadFileCompleted, webclient10.DownloadFileCompleted
+        downloadsPending -= 1
+        If downloadsPending > 0 Then Return
         Me.Hide()
         Form1.Show()
     End Sub

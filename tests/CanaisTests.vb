@@ -11,7 +11,7 @@ Public Class CanaisTests
         Return condition()
     End Function
 
-    ' Runs prepare in a fresh working folder, shows a new splash there and waits for Form1.
+    ' Runs prepare in a fresh working folder, shows a new splash there, waits for Form1 and checks the lists.
     Private Shared Sub StartUp(ByVal prepare As Action)
         IO.Directory.SetCurrentDirectory(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())).FullName)
         For Each main In Application.OpenForms.OfType(Of Form1)().ToList()
@@ -24,15 +24,16 @@ Public Class CanaisTests
         Assert.Equal(New Drawing.Point(area.Width - splash.Width, area.Height - splash.Height), splash.Location)
         Assert.True(Until(Function() Application.OpenForms.OfType(Of Form1)().Any(Function(f) f.Visible)))
         Assert.False(splash.Visible)
+        ' Every list that can be saved is whole by the time Form1 opens.
+        For Each list In IO.Directory.GetFiles(Stubs)
+            Dim saved = IO.Path.Combine("Pacote de Canais", IO.Path.GetFileName(list))
+            If Not IO.Directory.Exists(saved) Then Assert.Equal(IO.File.ReadAllText(list), IO.File.ReadAllText(saved))
+        Next
     End Sub
 
     <Fact>
     Public Sub StartUpDownloadsTheNineListsThenOpensForm1()
         StartUp(Sub() Assert.False(IO.Directory.Exists("Pacote de Canais")))
-        For Each list In IO.Directory.GetFiles(Stubs)
-            Dim saved = IO.Path.Combine("Pacote de Canais", IO.Path.GetFileName(list))
-            Assert.True(Until(Function() IO.File.Exists(saved) AndAlso IO.File.ReadAllText(saved) = IO.File.ReadAllText(list)), saved)
-        Next
     End Sub
 
     <Fact>
