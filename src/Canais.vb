@@ -37,7 +37,7 @@ Public Class Canais
     ''' This runs as each of the nine downloads ends, on success, error or cancellation alike, because
     ''' e.Error is not checked, and opens Form1 once the last one has ended.
     ''' </summary>
-    Private Sub webclient10_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles webclient2.DownloadFileCompleted, webclient3.DownloadFileCompleted, webclient4.DownloadFileCompleted, webclient5.DownloadFileCompleted, webclient6.DownloadFileCompleted, webclient7.DownloadFileCompleted, webclient8.DownloadFileCompleted, webclient9.DownloadFileCompleted, webclient10.DownloadFileCompleted
+    Private Sub Download_Completed(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles webclient2.DownloadFileCompleted, webclient3.DownloadFileCompleted, webclient4.DownloadFileCompleted, webclient5.DownloadFileCompleted, webclient6.DownloadFileCompleted, webclient7.DownloadFileCompleted, webclient8.DownloadFileCompleted, webclient9.DownloadFileCompleted, webclient10.DownloadFileCompleted
         downloadsPending -= 1
         If downloadsPending > 0 Then Return
         Me.Hide()
